@@ -31,7 +31,7 @@ Module Module1
             Next
             file.Close()
             Console.WriteLine("Done")
-            ReadInstruemtError(digi)
+            ReadInstrumentError(digi)
         Catch ex As Exception
             Console.WriteLine()
             Console.WriteLine("Exception Error:")
@@ -54,7 +54,7 @@ Module Module1
     End Sub
 
 
-    Sub ReadInstruemtError(ByVal agDrvr As Ivi.Driver.Interop.IIviDriver)
+    Sub ReadInstrumentError(ByVal agDrvr As Ivi.Driver.Interop.IIviDriver)
         ' Starting at a nonzero code makes the loop query at least once. Both variables are Object
         ' so ErrorQuery can fill them by reference.
         Dim errorCode As Object = 999
